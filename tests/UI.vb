@@ -1,0 +1,77 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Drives the forms as a user does: a timer answers the dialog that a step opens.
+''' </summary>
+Friend Module UI
+
+    ''' <summary>
+    ''' A fresh copy of the sample data file, and the data layer pointed at it.
+    ''' </summary>
+    Function UseSample() As String
+        Dim file As String = Path.GetTempFileName()
+        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample.xml"), file, True)
+        DAL.DataFile.FileName = file
+        Return file
+    End Function
+
+    ''' <summary>
+    ''' Runs act; the first form titled title that shows meanwhile is handed to answer.
+    ''' </summary>
+    Sub Answer(ByVal title As String, ByVal answer As Action(Of Form), ByVal act As Action)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If f.Text = title And f.Visible Then
+                                       t.Stop()
+                                       answer(f)
+                                       Exit Sub
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        act()
+        t.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' Fills the query dialog and presses its OK.
+    ''' </summary>
+    Function Query(ByVal code1 As String, ByVal code2 As String, ByVal date1 As String, ByVal date2 As String) As Action(Of Form)
+        Return Sub(f)
+                   Find(f, "txtDWCode1").Text = code1
+                   Find(f, "txtDWCode2").Text = code2
+                   Find(f, "txtDate1").Text = date1
+                   Find(f, "txtDate2").Text = date2
+                   CType(Find(f, "btnOK"), Button).PerformClick()
+               End Sub
+    End Function
+
+    Function Find(ByVal parent As System.Windows.Forms.Control, ByVal name As String) As System.Windows.Forms.Control
+        Return parent.Controls.Find(name, True)(0)
+    End Function
+
+    Function Grid(ByVal f As Form) As DataGridView
+        Return Find(f, "dg1")
+    End Function
+
+    ''' <summary>
+    ''' The grid's cell texts by row, under the column headers.
+    ''' </summary>
+    Function Cell(ByVal g As DataGridView, ByVal row As Integer, ByVal header As String) As String
+        For Each col As DataGridViewColumn In g.Columns
+            If col.HeaderText = header Then Return Convert.ToString(g.Rows(row).Cells(col.Index).Value)
+        Next
+        Throw New ArgumentException(header)
+    End Function
+
+    ''' <summary>
+    ''' Opens a report form as the host does, answering its query dialog.
+    ''' </summary>
+    Function Open(ByVal id As Forms, Optional ByVal query As Action(Of Form) = Nothing) As Form
+        Dim f As Form = Report.CreateForm(id)
+        Answer("查询", If(query, Sub(q) q.Close()), Sub() f.Show())
+        Return f
+    End Function
+
+End Module
