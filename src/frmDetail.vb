@@ -427,11 +427,13 @@ Friend Class frmDetail
                      Model.Constant.VouchType.A06_采购入库单, Model.Constant.VouchType.A04_发货单
                     Dim frm As Form = OrderView.Orders.Create.CreateOrderForm([cType], cCode)
                     frm.ShowDialog()
+                    frm.Dispose()
                     Exit Sub
                 Case Model.Constant.VouchType.A17_其它应收单, Model.Constant.VouchType.A18_其它应付单, _
                      Model.Constant.VouchType.A19_收款单, Model.Constant.VouchType.A20_付款单
                     Dim frm As Form = OrderView.Orders.Create.CreateOrderForm([cType], cCode)
                     frm.ShowDialog()
+                    frm.Dispose()
                     Exit Sub
             End Select
         Catch ex As Exception

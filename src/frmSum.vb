@@ -312,6 +312,7 @@ Friend Class frmSum
                 Dim frm As New frmDetail(bType, uid, frmQuery.dDate1, frmQuery.dDate2)
 
                 frm.ShowDialog()
+                frm.Dispose()
             End With
         Catch ex As Exception
             myMsg(ex.Message, "提示")
