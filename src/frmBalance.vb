@@ -88,8 +88,8 @@ Friend Class frmBalance
         End With
         ' The layout key holds both flags, so each customer/vendor and opening/closing view keeps
         ' its own saved layout; saving and printing use the same key.
-        Dim name1 As String = Me.GetType.ToString & "_" & bType & "_" & bEndBalance
-        DataGridSetting.DataGridSetting.Create().SettingDataGridView(name1, "dg1", dg1)
+        Dim name As String = Me.GetType.ToString & "_" & bType & "_" & bEndBalance
+        DataGridSetting.DataGridSetting.Create().SettingDataGridView(name, "dg1", dg1)
     End Sub
     ''' <summary>
     ''' Only the category tree is reloaded; the grid fills when a node is selected.
@@ -113,7 +113,7 @@ Friend Class frmBalance
         End If
         Return info
     End Function
-    Private Sub frmCusBeginBalance_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmBalance_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         IniToolStrip()
         IniDataGridViewColumn()
         RefreshData()

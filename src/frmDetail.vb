@@ -397,8 +397,8 @@ Friend Class frmDetail
                 dg1.SettingColumns()
 
             Case Me.TS.TDefine2.Name
-                Dim cKey_1 As String = Me.GetType().ToString & "_" & bType
-                DataGridSetting.DataGridSetting.Create.SaveDataGridViewSetting(cKey_1, dg1.Name, dg1)
+                cKey = Me.GetType().ToString & "_" & bType
+                DataGridSetting.DataGridSetting.Create.SaveDataGridViewSetting(cKey, dg1.Name, dg1)
 
             Case Me.TS.T20_Refresh.Name
                 Me.ShowData()
